@@ -20,7 +20,7 @@ Partial Class _createuser
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Session.Item("Login") = False Then
-            Session.Item("mLastLink") = "changepwd.aspx"
+            Session.Item("mLastLink") = "create_user.aspx"
             Response.Redirect("Login.aspx")
         End If
         Me.Title = "::CSE:: Create User"
