@@ -11,10 +11,10 @@ Partial Class _createuser
     Public mPassUserCode As String
     Public mpassUesrName As String
     Public mUserPanel As String
-    Private Shared mSort As String
-    Private Shared mOrder As String
+    Private mSort As String
+    Private mOrder As String
 
-    Private Shared MyDataView As DataView
+    Private MyDataView As DataView
     Private Shared MyDataViewMgr As DataView
 
 
@@ -26,6 +26,9 @@ Partial Class _createuser
         Me.Title = "::CSE:: Create User"
         Set_Variable()
         Set_Variable()
+        mSort = ViewState("mSort")
+        mOrder = ViewState("mOrder")
+        MyDataView = Session.Item("MyDataView")
         If Page.IsPostBack = False Then
             Me.Title = "::CSE:: Create User"
             mSort = ""
@@ -58,7 +61,7 @@ Partial Class _createuser
                     If TextBox1.Text = "" Then
                         Exit Sub
                     End If
-                    MySqlInf = "Update usermast set UserName='" & MySqlHelper.EscapeString(TextBox2.Text) & "', UserPass='" & MySqlHelper.EscapeString(TextBox7.Text) & "',UserType='" & MySqlHelper.EscapeString(Drop02.SelectedValue) & "' where UserCode='" & MySqlHelper.EscapeString(TextBox1.Text) & "'"
+                    MySqlInf = "Update usermast set UserName='" & MySqlHelper.EscapeString(TextBox2.Text) & "', UserPass=COALESCE(NULLIF('" & MySqlHelper.EscapeString(TextBox7.Text) & "',''),UserPass),UserType='" & MySqlHelper.EscapeString(Drop02.SelectedValue) & "' where UserCode='" & MySqlHelper.EscapeString(TextBox1.Text) & "'"
                     rst = objDataClass.Data_Process(MySqlInf)
                     If rst = 0 Then
                         lblMsg.Text = "Update Successfully"
@@ -105,13 +108,17 @@ Partial Class _createuser
         If Len(TextBox1.Text) = 0 Then
             Exit Sub
         End If
-        objDataClass.db.Open()
-        MySqlInf = "delete from usermast where usercode=@UserCode"
-        MySqlCmd = New MySqlCommand(MySqlInf, objDataClass.db)
-        MySqlCmd.Parameters.AddWithValue("@UserCode", TextBox1.Text)
-        MySqlCmd.ExecuteNonQuery()
-        objDataClass.db.Close()
-        If rst = 0 Then
+        Try
+            objDataClass.db.Open()
+            MySqlInf = "delete from usermast where usercode=@UserCode"
+            MySqlCmd = New MySqlCommand(MySqlInf, objDataClass.db)
+            MySqlCmd.Parameters.AddWithValue("@UserCode", TextBox1.Text)
+            rst = MySqlCmd.ExecuteNonQuery()
+        Catch
+        Finally
+            objDataClass.db.Close()
+        End Try
+        If rst > 0 Then
             lblMsg.Text = "Delete Successfully"
         Else
             lblMsg.Text = "Deletion Failed"
@@ -127,8 +134,9 @@ Partial Class _createuser
     Protected Sub cmdSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSearch.Click
         lblMsg.Text = ""
         Try
-            MySqlInf = "select a.UserCode,a.UserName,a.UserPass,b.Data from  usermast a,csehelp b where a.UserType=b.code"
+            MySqlInf = "select a.UserCode,a.UserName,b.Data from  usermast a,csehelp b where a.UserType=b.code"
             MyDataView = objDataClass.DataTable_Populate(MySqlInf).DefaultView
+            Session.Item("MyDataView") = MyDataView
             GV.PageIndex = 0
             Grid_Databind()
             GridPanel.Visible = True
@@ -192,6 +200,8 @@ Partial Class _createuser
             objDataClass.db.Close()
         Catch ex As Exception
             lblMsg.Text = "Record Searching Operation -  Error" & Err.Description
+        Finally
+            objDataClass.db.Close()
         End Try
     End Sub
 
@@ -205,6 +215,8 @@ Partial Class _createuser
         Else
             mOrder = " desc"
         End If
+        ViewState("mSort") = mSort
+        ViewState("mOrder") = mOrder
         Grid_Databind()
     End Sub
 
@@ -263,6 +275,7 @@ Partial Class _createuser
             UpdateStatus = True
         Catch
             UpdateStatus = False
+            lblMsg.Text = "Duplicate Checking - Error:" & Err.Description
         End Try
     End Function
 End Class

@@ -2,10 +2,10 @@
 Public Class PageTests
     Private ReadOnly Stamp As String = DateTime.Now.Ticks.ToString
 
-    Private Shared Function SignedIn() As Browser
+    Private Shared Function SignedIn(Optional ByVal name As String = "admin", Optional ByVal pass As String = "admin") As Browser
         Dim b As New Browser
         b.Open("create_user.aspx")
-        b.Post("TextBox1", "admin", "TextBox2", "admin", "cmdLogin", "Login")
+        b.Post("TextBox1", name, "TextBox2", pass, "cmdLogin", "Login")
         Return b
     End Function
 
@@ -61,6 +61,7 @@ Public Class PageTests
         Assert.Contains("<td>admin</td><td>Administrator</td>", b.Post("cmdSearch", "Search"))
         Assert.Equal(10, Find(b, Stamp).Count)
         Assert.Equal(Stamp & "00", Rows(b.Post("__EVENTTARGET", "GV", "__EVENTARGUMENT", "Sort$UserName"))(0).Groups(2).Value)
+        SignedIn() ' another user opening the page leaves this one's sort alone
         Assert.Equal(Stamp & "10", Rows(b.Post("__EVENTTARGET", "GV", "__EVENTARGUMENT", "Sort$UserName"))(0).Groups(2).Value)
         Dim last = Rows(b.Post("__EVENTTARGET", "GV", "__EVENTARGUMENT", "Page$2"))
         Assert.Equal(Stamp & "00", Assert.Single(last).Groups(2).Value)
@@ -84,6 +85,7 @@ Public Class PageTests
         b.Post("__EVENTTARGET", "GV", "__EVENTARGUMENT", "Select$0")
         Assert.Contains("Update Successfully", b.Post("TextBox2", Stamp & "x", "cmdSubmit", "Update"))
         Assert.Equal(Stamp & "x", Find(b, Stamp)(0).Groups(2).Value)
+        Assert.Contains("::CSE:: Create User", SignedIn(Stamp & "x", "pw").Html) ' an empty password box keeps the password
         b.Post("__EVENTTARGET", "GV", "__EVENTARGUMENT", "Select$0")
         Assert.Contains("Delete Successfully", b.Post("cmdDelete", "Delete"))
         Assert.Empty(Find(b, Stamp))
