@@ -197,7 +197,6 @@ Partial Class _createuser
                 cmdSearchClose_Click(sender, e)
             End If
             rdr.Close()
-            objDataClass.db.Close()
         Catch ex As Exception
             lblMsg.Text = "Record Searching Operation -  Error" & Err.Description
         Finally
