@@ -5,7 +5,6 @@ Partial Class _createuser
     Inherits System.Web.UI.Page
     Dim MySqlCmd As MySqlCommand
     Dim MySqlInf As String
-    Dim mErrorNo As Integer
     Private objDataClass As New myDataClass
     Public mpassUserType As String
     Public mPassUserCode As String
@@ -15,8 +14,6 @@ Partial Class _createuser
     Private mOrder As String
 
     Private MyDataView As DataView
-    Private Shared MyDataViewMgr As DataView
-
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Session.Item("Login") = False Then
@@ -101,10 +98,8 @@ Partial Class _createuser
     End Sub
 
     Protected Sub cmdDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDelete.Click
-        Dim SqlInf As String
         Dim rst As Integer
         lblMsg.Text = ""
-        Dim student As String = ""
         If Len(TextBox1.Text) = 0 Then
             Exit Sub
         End If
