@@ -22,7 +22,6 @@ Partial Class _createuser
         End If
         Me.Title = "::CSE:: Create User"
         Set_Variable()
-        Set_Variable()
         mSort = ViewState("mSort")
         mOrder = ViewState("mOrder")
         MyDataView = Session.Item("MyDataView")
